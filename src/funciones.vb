@@ -21,7 +21,7 @@ Public Class funciones
         While Form1.sitio_DV_linea = False
             Try
                 'Solo verifica si el sitio esta disponible
-                Dim verificacion As String = webRequestPOST("&origen=instalador", 10, "https://servicio.example/v4/verificar_comunicacion.ashx")
+                Dim verificacion As String = webRequestPOST("&origen=instalador", 10, ConfigurationManager.AppSettings("servicio"))
 
                 If verificacion = "OK" Then
                     Form1.sitio_DV_linea = True
@@ -49,9 +49,9 @@ Public Class funciones
 
 
             If programa.Contains("icono") = False Then
-                wclient.DownloadFileAsync(New Uri("http://descargas.example/Admin/actualizaciones/" & programa & ".exe"), "c:\VelrarenNet\" & programa & ".exe")
+                wclient.DownloadFileAsync(New Uri(ConfigurationManager.AppSettings("descargas") & programa & ".exe"), "c:\VelrarenNet\" & programa & ".exe")
             Else
-                wclient.DownloadFileAsync(New Uri("http://descargas.example/Admin/actualizaciones/" & programa & ".ico"), "c:\VelrarenNet\" & programa & ".ico")
+                wclient.DownloadFileAsync(New Uri(ConfigurationManager.AppSettings("descargas") & programa & ".ico"), "c:\VelrarenNet\" & programa & ".ico")
             End If
 
 
@@ -114,12 +114,15 @@ Public Class funciones
             Dim proceso As Process
             For Each proceso In processlist 'Condición para buscar en la lista de procesos 
                 If proceso IsNot Nothing Then 'Si la lista de procesos no está vacia 
-                    If (proceso.ProcessName = programa) Then 'Si el proceso buscado se encuentra en la lista 
-                        instalando = True
-                        Exit For
-                    Else
-                        instalando = False
-                    End If
+                    Try
+                        If (proceso.ProcessName = programa) Then 'Si el proceso buscado se encuentra en la lista 
+                            instalando = True
+                            Exit For
+                        Else
+                            instalando = False
+                        End If
+                    Catch ex As InvalidOperationException 'El proceso terminó después de tomar la lista
+                    End Try
                 End If
             Next 'Recorre el siguiente en la lista de procesos 
         End While ' CIERRE DEL BUCLE 
@@ -233,7 +236,7 @@ Public Class funciones
 
         Try
             ' Create a request using a URL that can receive a post. 
-            Dim request As WebRequest = WebRequest.Create("https://api.pushover.net/1/messages.xml")
+            Dim request As WebRequest = WebRequest.Create(ConfigurationManager.AppSettings("push"))
             ' Set the Method property of the request to POST.
             request.Method = "POST"
             CType(request, HttpWebRequest).UserAgent = ".NET Framework Example Client"
