@@ -3,6 +3,7 @@ Public Class Form1
     Public sitio_DV_linea As Boolean
 
     Private Sub Form1_Shown(sender As Object, e As EventArgs) Handles Me.Shown
+        RemoveHandler Shown, AddressOf Form1_Shown 'Mono lo vuelve a lanzar cuando ProgramRun muestra la ventana otra vez
         Label1.Text = "Verificando la conexión con el servidor"
         funciones.sitio_linea()
 
