@@ -4,8 +4,9 @@
 Module ShellFueraDeWindows
 
     Public Function Shell(PathName As String, Optional Style As AppWinStyle = AppWinStyle.MinimizedFocus) As Integer
-        If PathName.EndsWith(".exe") Then Return Interaction.Shell("mono """ & Path.GetFullPath(PathName) & """", Style)
-        Return Interaction.Shell("""" & Path.GetFullPath(PathName) & """", Style)
+        Dim ruta As String = """" & Path.GetFullPath(PathName) & """"
+        If PathName.EndsWith(".exe") Then ruta = "mono " & ruta
+        Return Interaction.Shell(ruta, Style)
     End Function
 
 End Module
