@@ -44,8 +44,10 @@ Public Class funciones
             esperarSegundos(0.01)
 
             Dim wclient As New System.Net.WebClient
+            Dim errorDescarga As Exception = Nothing
 
             AddHandler wclient.DownloadProgressChanged, AddressOf OnDownloadProgressChanged
+            AddHandler wclient.DownloadFileCompleted, Sub(sender, e) errorDescarga = e.Error
 
 
             If programa.Contains("icono") = False Then
@@ -62,6 +64,7 @@ Public Class funciones
             RemoveHandler wclient.DownloadProgressChanged, AddressOf OnDownloadProgressChanged
 
             esperarSegundos(0.5)
+            If errorDescarga IsNot Nothing Then Throw errorDescarga
             Return True
         Catch ex As Exception
             MsgBox("Ocurrio un problema al descargar " & programa)
@@ -220,7 +223,7 @@ Public Class funciones
         Dim negritas As String = "<b>Mensaje: </b>"
 
 
-        post_msg_push = "&token=<PUSHOVER_APP_TOKEN>&user=<PUSHOVER_USER_KEY>&message=" & negritas & mensaje & "&title=" & titulo & "&device=" & destinatarios & "&html=1"
+        post_msg_push = "&token=<PUSHOVER_APP_TOKEN>&user=<PUSHOVER_USER_KEY>&message=" & WebUtility.UrlEncode(negritas & mensaje) & "&title=" & WebUtility.UrlEncode(titulo) & "&device=" & WebUtility.UrlEncode(destinatarios) & "&html=1"
         Try
             Hilo_Push()
             Return True
@@ -274,7 +277,7 @@ Public Class funciones
             response.Close()
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub

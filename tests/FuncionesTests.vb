@@ -2,13 +2,15 @@ Public Class FuncionesTests
 
     <Fact>
     Public Sub WebRequestPOST_AnswersKOWhenNothingListens()
+        Assert.Equal("KO", funciones.webRequestPOST("&origen=instalador", 5, "http://127.0.0.1:" & PuertoCerrado() & "/"))
+    End Sub
+
+    Friend Shared Function PuertoCerrado() As Integer
         Dim cerrado As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         cerrado.Start()
-        Dim puerto As Integer = CType(cerrado.LocalEndpoint, Net.IPEndPoint).Port
+        PuertoCerrado = CType(cerrado.LocalEndpoint, Net.IPEndPoint).Port
         cerrado.Stop()
-
-        Assert.Equal("KO", funciones.webRequestPOST("&origen=instalador", 5, "http://127.0.0.1:" & puerto & "/"))
-    End Sub
+    End Function
 
     <Fact>
     Public Sub Verificar_WaitsUntilTheProcessEnds()

@@ -41,4 +41,25 @@ Public Class InstalacionTests
         Assert.EndsWith("Erase ""c:\VelrarenNet\KillinstaladorPN.bat""", bat)
     End Sub
 
+    <Fact>
+    Public Sub Download_AnswersFalseWhenTheServerDoesNotAnswer()
+        Dim ajustes = Configuration.ConfigurationManager.AppSettings
+        Dim descargas As String = ajustes("descargas")
+        GetType(Specialized.NameObjectCollectionBase).GetProperty("IsReadOnly", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(ajustes, False)
+        ajustes("descargas") = "http://127.0.0.1:" & FuncionesTests.PuertoCerrado() & "/"
+        Dim cerrarAviso As New Windows.Forms.Timer With {.Interval = 200, .Enabled = True} 'cierra el MsgBox del error
+        AddHandler cerrarAviso.Tick, Sub()
+                                         For Each aviso In Windows.Forms.Application.OpenForms.OfType(Of Windows.Forms.Form).Where(Function(f) f.Modal).ToList()
+                                             aviso.Close()
+                                         Next
+                                     End Sub
+        Try
+            Assert.False(funciones.Download("VelrarenNet", "Descargando VelrarenNet..."))
+        Finally
+            cerrarAviso.Dispose()
+            ajustes("descargas") = descargas
+            InstaladorPN.My.MyProject.Forms.Form1 = Nothing 'la instalación empieza con una ventana nueva
+        End Try
+    End Sub
+
 End Class
