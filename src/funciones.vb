@@ -133,8 +133,7 @@ Public Class funciones
     End Function
 
     Private Shared Sub OnDownloadProgressChanged(ByVal sender As Object, ByVal e As System.Net.DownloadProgressChangedEventArgs)
-        Dim aValue As Integer = e.ProgressPercentage
-        Form1.ProgressBar1.Value = aValue
+        Form1.ProgressBar1.Value = e.ProgressPercentage
     End Sub
 
 
