@@ -245,16 +245,16 @@ Public Class funciones
             ' Set the Credentials property of the request to the default system credentials.
             request.Credentials = CredentialCache.DefaultNetworkCredentials
 
-            Dim dataStream_Post As Byte() = System.Text.Encoding.UTF8.GetBytes(post_msg_push)
+            Dim postBytes As Byte() = System.Text.Encoding.UTF8.GetBytes(post_msg_push)
 
             request.ContentType = "application/x-www-form-urlencoded"
 
-            request.ContentLength = dataStream_Post.Length
+            request.ContentLength = postBytes.Length
 
             ' Get the request stream.
             Dim dataStreamPost As Stream = request.GetRequestStream()
             ' Write the data to the request stream.
-            dataStreamPost.Write(dataStream_Post, 0, dataStream_Post.Length)
+            dataStreamPost.Write(postBytes, 0, postBytes.Length)
             ' Close the Stream object.
             dataStreamPost.Close()
 
