@@ -8,9 +8,9 @@ Public Class funciones
 
     Public Shared Sub esperarSegundos(segundos As Double) 'Esta funcion hace esperar sin congelar la aplicacion
         Dim Esperar As TimeSpan = TimeSpan.Parse("0.00:00:" & segundos.ToString.Replace(",", "."))
-        Dim TmpInicio As DateTime = DateTime.Now.Add(Esperar)
+        Dim TmpFin As DateTime = DateTime.Now.Add(Esperar)
         Dim Tmp As DateTime = DateTime.Now
-        While DateTime.Compare(Tmp, TmpInicio) < 0
+        While DateTime.Compare(Tmp, TmpFin) < 0
             Tmp = DateTime.Now
             Application.DoEvents() 'de procesar mensajes de windows
         End While
